@@ -25,7 +25,7 @@ Public Class ndButton
     Private m_imgBackImage As Image
     Private m_AutoSize As Boolean
     Private m_Split As ndGuiSplitStructure
-    Private m_ToolTipControl As ToolTip
+    Private m_ToolTipControl As ToolTip = New ToolTip
 
     ''' <summary>
     ''' Shadows Control.Text and shares m_Text with ndText.
@@ -41,10 +41,14 @@ Public Class ndButton
     End Property
 
     <Category("PriviZo 属性"), Description("背景图片的切割位置（Width1,Height1,Width2,Height2）")> _
-    Public ReadOnly Property ndSplit() As String
+    Public Property ndSplit() As String
         Get
             Return m_Split.GetString
         End Get
+        Set(ByVal Value As String)
+            m_Split = New ndGuiSplitStructure(Value)
+            InvalidateEx()
+        End Set
     End Property
 
     <Category("PriviZo 属性"), Description("鼠标离开后显示的图片")> _
@@ -336,25 +340,25 @@ Public Class ndButton
         GraphicSupport.WriteText(g, ndText, ndTextFont, Me.Enabled, ndTextAlign, ndTextColor, iXLeftHoldPlace, iYTopHoldPlace, Me.Width - (iXLeftHoldPlace + iXRightHoldPlace), Me.Height - (iYTopHoldPlace + iYBomHoldPlace) + 1 - iToolTipHeight)
     End Sub
 
-    Private Sub MainForm_Resize(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub MainForm_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
         Me.Invalidate()
         ' With auto-size on, the size follows the currently shown image. If the state images
         ' differ in size, a resize snaps the button to whichever image is showing.
         If Me.ndAutoSize AndAlso Not m_imgBackImage Is Nothing Then Me.Size = m_imgBackImage.Size
     End Sub
 
-    Private Sub ndButton_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub ndButton_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseDown
         ' Without a pressed image the button shows the leave image while it is pressed.
         m_imgBackImage = IIf(Not Me.ndImageMouseDown Is Nothing, Me.ndImageMouseDown, Me.ndImageMouseLeave)
         Me.Invalidate()
     End Sub
 
-    Private Sub ndButton_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ndButton_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.MouseLeave
         m_imgBackImage = Me.ndImageMouseLeave
         Me.Invalidate()
     End Sub
 
-    Private Sub ndButton_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub ndButton_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseMove
         ' The pressed image is kept while the left button is held. The identity check stops a
         ' repaint on every mouse move once the hover image is showing.
         If e.Button <> Windows.Forms.MouseButtons.Left AndAlso m_imgBackImage IsNot Me.ndImageMouseHover Then
@@ -366,7 +370,7 @@ Public Class ndButton
         m_ToolTipControl.Active = True
     End Sub
 
-    Private Sub ndButton_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub ndButton_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseUp
         ' MouseUp hides the tooltip and re-registers its text, and the next MouseMove turns it
         ' back on.
         m_ToolTipControl.Active = False

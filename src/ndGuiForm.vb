@@ -77,12 +77,16 @@ Public Class ndGuiForm
     ''' 背景图片的切割位置
     ''' </summary>
     <Category("PriviZo 属性"), Description("背景图片的切割位置（Width1,Height1,Width2,Height2）")> _
-    Public ReadOnly Property ndSplit() As String
+    Public Property ndSplit() As String
         Get
             ' Same "Width1,Height1,Width2,Height2" text that the string constructor of
             ' ndGuiSplitStructure reads.
             Return m_Split.GetString
         End Get
+        Set(ByVal Value As String)
+            m_Split = New ndGuiSplitStructure(Value)
+            Invalidate()
+        End Set
     End Property
 
     ''' <summary>
@@ -170,16 +174,25 @@ Public Class ndGuiForm
     ''' <summary>
     ''' 窗口大小变化时
     ''' </summary>
-    Private Sub MainForm_Resize(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub MainForm_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
         ' The band and grid sizes depend on the client size, so the whole window is repainted, not
         ' only the newly exposed strip.
         Invalidate() '重新绘制窗口
     End Sub
 
     ''' <summary>
+    ''' 鼠标按下
+    ''' </summary>
+    Private Sub Form_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseDown
+        ' Records the grab point that Form_MouseMove measures against and starts the drag.
+        m_MousePoint = e.Location
+        m_MouseDown = True
+    End Sub
+
+    ''' <summary>
     ''' 鼠标移动
     ''' </summary>
-    Private Sub Form_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub Form_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseMove
         ' Only borderless windows drag. e.X and e.Y move with the window, so the offset from the
         ' grab point is the step. Grabbed at (10,5) with the cursor now at (15,8), the window
         ' moves by (5,3).
@@ -191,7 +204,7 @@ Public Class ndGuiForm
     ''' <summary>
     ''' 鼠标抬起
     ''' </summary>
-    Private Sub Form_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub Form_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseUp
         ' Ends the drag. Outside borderless mode the flag is left as it is.
         If FormBorderStyle = FormBorderStyle.None Then m_MouseDown = False
     End Sub
