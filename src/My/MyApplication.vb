@@ -117,10 +117,11 @@ Namespace My
                 Dim subPath As String = path.Replace("/", "\")
                 Dim lvls As String() = subPath.Split("\"c)
                 ' Each prefix is created in turn. "C:\T\91Share\" splits into "C:", "T", "91Share"
-                ' and "", so the last join is the full path.
+                ' and "", so the last join is the full path. A rooted "\tmp\91Share\" starts with
+                ' the empty prefix, which is skipped.
                 For n As Integer = 1 To lvls.Length
                     Dim item As String = String.Join("\", lvls, 0, n)
-                    If Not My.Computer.FileSystem.DirectoryExists(item) Then
+                    If item.Length > 0 AndAlso Not My.Computer.FileSystem.DirectoryExists(item) Then
                         My.Computer.FileSystem.CreateDirectory(item)
                     End If
                 Next
