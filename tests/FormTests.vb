@@ -73,6 +73,41 @@ Public Class FormTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' Mean row of the pixels that the test picks out, such as the dark pixels of black text.
+    ''' </summary>
+    Private Shared Function InkRow(ByVal bmp As Bitmap, ByVal isInk As Func(Of Color, Boolean)) As Double
+        Dim rows As New List(Of Integer)
+        For y As Integer = 0 To bmp.Height - 1
+            For x As Integer = 0 To bmp.Width - 1
+                If isInk(bmp.GetPixel(x, y)) Then rows.Add(y)
+            Next
+        Next
+        Return rows.Average()
+    End Function
+
+    <Fact>
+    Public Sub HintOnTheButtonMovesTheCaptionUpAndStandsBelowIt()
+        Dim black As Func(Of Color, Boolean) = Function(c) c.R < 100 AndAlso c.G < 100 AndAlso c.B < 100
+        Dim red As Func(Of Color, Boolean) = Function(c) c.R > 150 AndAlso c.G < 100
+        Using button As New ndButton()
+            button.Size = New Size(200, 80)
+            button.ndTextAlign = ContentAlignment.MiddleCenter
+            button.ndTextColor = Color.Black
+            button.ndText = "Caption"
+            button.ndToolTip = "hint"
+            button.ndToolTipColor = Color.Red
+            button.ndToolTipFont = New Font(button.Font.FontFamily, 16, GraphicsUnit.Pixel)
+            Dim alone As Double = InkRow(Painted(button), black)
+            button.ndShowToolTipOnButton = True
+            Dim both As Bitmap = Painted(button)
+            ' With middle alignment the caption moves up by half the hint's height.
+            Dim hintHeight As Integer = CInt(Graphics.FromImage(both).MeasureString("hint", button.ndToolTipFont).Height)
+            Assert.InRange(alone - InkRow(both, black), hintHeight / 2 - 1, hintHeight / 2 + 1)
+            Assert.True(InkRow(both, red) > InkRow(both, black) + 5)
+        End Using
+    End Sub
+
     <Fact>
     Public Sub BorderlessFormIsDraggedByTheMouse()
         Using form As New LauncherForm()
