@@ -12,22 +12,30 @@ Public Class LaunchTests
     Private ReadOnly StandIn As String = Path.Combine(Here, "SuiteStandIn.exe")
     ' The launcher's own config file, the one place outside the test's folder that a test writes.
     Private ReadOnly ConfigPath As String = Environment.GetFolderPath(Environment.SpecialFolder.CommonProgramFiles).TrimEnd("\"c) + "\PriviZo\pritaTor.cfg"
-    Private ReadOnly SavedConfig As Byte()
+    Private ConfigCleared As Boolean
+    Private SavedConfig As Byte()
     Private ReadOnly TempFolder As String = Path.Combine(Path.GetTempPath(), "launcher-test-" & Guid.NewGuid.ToString("N"))
     Private ReadOnly Started As New List(Of Process)
 
     Public Sub New()
         Directory.CreateDirectory(TempFolder)
+    End Sub
+
+    ''' <summary>
+    ''' Starts a launcher test with no program remembered; Dispose puts back what was there.
+    ''' </summary>
+    Private Sub ClearConfig()
         Directory.CreateDirectory(Path.GetDirectoryName(ConfigPath))
         If File.Exists(ConfigPath) Then SavedConfig = File.ReadAllBytes(ConfigPath)
         File.Delete(ConfigPath)
+        ConfigCleared = True
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
         For Each p As Process In Started
             If Not p.HasExited Then p.Kill()
         Next
-        File.Delete(ConfigPath)
+        If ConfigCleared Then File.Delete(ConfigPath)
         If SavedConfig IsNot Nothing Then File.WriteAllBytes(ConfigPath, SavedConfig)
         Directory.Delete(TempFolder, True)
     End Sub
@@ -48,6 +56,7 @@ Public Class LaunchTests
     End Function
 
     Private Sub Remember(ByVal program As String)
+        ClearConfig()
         Dim config As New Dictionary(Of String, String)
         config.Add("iphone", program)
         Assert.True(LauncherForm.Serialize(ConfigPath, config))
@@ -86,6 +95,7 @@ Public Class LaunchTests
 
     <Fact>
     Public Sub ProgramIsChosenCheckedAndRemembered()
+        ClearConfig()
         Dim launcher As Process = StartLauncher("first")
         Answer("OK", "key Return")
         ' The launcher itself has no suite version: it is refused, and the dialog comes again.
