@@ -28,16 +28,17 @@ Public Class GraphicSupport
     ''' the control is not enabled.
     ''' </summary>
     Public Shared Sub WriteText(ByVal g As Graphics, ByVal text As String, ByVal font As Font, ByVal enabled As Boolean, ByVal align As ContentAlignment, ByVal color As Color, ByVal x As Integer, ByVal y As Integer, ByVal width As Integer, ByVal height As Integer)
+        Dim box As New Rectangle(x, y, width, height)
         Using format As New StringFormat()
             ' Near, Center and Far are 0, 1 and 2, the same numbers as the row and column.
             format.Alignment = CType(AlignColumn(align), StringAlignment)
             format.LineAlignment = CType(AlignRow(align), StringAlignment)
             If enabled Then
                 Using brush As New SolidBrush(color)
-                    g.DrawString(text, font, brush, New Rectangle(x, y, width, height), format)
+                    g.DrawString(text, font, brush, box, format)
                 End Using
             Else
-                ControlPaint.DrawStringDisabled(g, text, font, color, New Rectangle(x, y, width, height), format)
+                ControlPaint.DrawStringDisabled(g, text, font, color, box, format)
             End If
         End Using
     End Sub

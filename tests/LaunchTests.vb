@@ -9,6 +9,7 @@ Public Class LaunchTests
     Implements IDisposable
 
     Private ReadOnly Here As String = AppDomain.CurrentDomain.BaseDirectory
+    Private ReadOnly LauncherProgram As String = Path.Combine(Here, "Launcher.exe")
     Private ReadOnly StandIn As String = Path.Combine(Here, "SuiteStandIn.exe")
     ' The launcher's own config file, the one place outside the test's folder that a test writes.
     Private ReadOnly ConfigPath As String = Environment.GetFolderPath(Environment.SpecialFolder.CommonProgramFiles).TrimEnd("\"c) + "\PriviZo\pritaTor.cfg"
@@ -52,7 +53,7 @@ Public Class LaunchTests
     End Function
 
     Private Function StartLauncher(ByVal argument As String) As Process
-        Return Start("mono", """" & Path.Combine(Here, "Launcher.exe") & """ """ & argument & """")
+        Return Start("mono", """" & LauncherProgram & """ """ & argument & """")
     End Function
 
     Private Sub Remember(ByVal program As String)
@@ -99,7 +100,7 @@ Public Class LaunchTests
         Dim launcher As Process = StartLauncher("first")
         Answer("OK", "key Return")
         ' The launcher itself has no suite version: it is refused, and the dialog comes again.
-        Answer("Open", "type """ & Path.Combine(Here, "Launcher.exe") & """", "key Return")
+        Answer("Open", "type """ & LauncherProgram & """", "key Return")
         Answer("OK", "key Return")
         Answer("OK", "key Return")
         Answer("Open", "type """ & StandIn & """", "key Return")
@@ -141,7 +142,7 @@ Public Class LaunchTests
     Public Sub CheckVersionAcceptsTheSupportedVersionOnly()
         Dim application As New Global.Launcher.My.MyApplication()
         Assert.True(application.CheckVersion(StandIn))
-        Assert.False(application.CheckVersion(Path.Combine(Here, "Launcher.exe")))
+        Assert.False(application.CheckVersion(LauncherProgram))
         Assert.False(application.CheckVersion("/bin/sleep"))
         Assert.False(application.CheckVersion(Path.Combine(TempFolder, "missing.exe")))
     End Sub
