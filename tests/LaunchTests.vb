@@ -3,7 +3,8 @@ Imports System.Text.RegularExpressions
 
 ''' <summary>
 ''' The launcher's jobs, run as its user runs it: Launcher.exe under Mono with MONO_IOMAP=all, the
-''' stand-in suite as the chosen program, and each test's own temporary folder as the temp folder.
+''' stand-in suite as the chosen program, and each test's own temporary folder as the temp folder
+''' and as the home folder, where Mono's file dialog keeps its state.
 ''' </summary>
 Public Class LaunchTests
     Implements IDisposable
@@ -47,6 +48,7 @@ Public Class LaunchTests
         info.RedirectStandardOutput = True
         info.EnvironmentVariables("MONO_IOMAP") = "all"
         info.EnvironmentVariables("TMPDIR") = TempFolder
+        info.EnvironmentVariables("HOME") = TempFolder
         Dim p As Process = Process.Start(info)
         Started.Add(p)
         Return p
