@@ -37,15 +37,14 @@ Public Class ndForm
     End Sub
 
     Protected Overrides Sub OnFormClosing(ByVal e As System.Windows.Forms.FormClosingEventArgs)
-        ' The base call raises FormClosing first, so any Cancel set by its handlers is overwritten
-        ' below.
+        ' The base call raises FormClosing first, so any Cancel set by its handlers is kept below.
         MyBase.OnFormClosing(e)
 
         Dim blnCancelClose As Boolean = False
         BeforeFormClose(blnCancelClose)                '关闭窗体前修正事件
-        ' Closing is cancelled only when CanClose is True and BeforeFormClose set the flag; if
-        ' either is False the form closes.
-        e.Cancel = CanClose And blnCancelClose         '是否取消这个事件
+        ' Closing is cancelled when a handler cancelled it, CanClose is False or BeforeFormClose
+        ' set the flag.
+        e.Cancel = e.Cancel OrElse Not CanClose OrElse blnCancelClose '是否取消这个事件
     End Sub
 
 

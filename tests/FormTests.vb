@@ -128,15 +128,19 @@ Public Class FormTests
     End Sub
 
     <Fact>
-    Public Sub EscapeClosesTheFormUnlessSwitchedOff()
-        Using kept As New ndForm(), closed As New ndForm()
+    Public Sub EscapeClosesTheFormUnlessSwitchedOffOrCancelled()
+        Using kept As New ndForm(), blocked As New ndForm(), cancelled As New ndForm(), closed As New ndForm()
             kept.PressEscCanClose = False
-            For Each form As ndForm In New ndForm() {kept, closed}
+            blocked.CanClose = False
+            AddHandler cancelled.FormClosing, Sub(sender, e) e.Cancel = True
+            For Each form As ndForm In New ndForm() {kept, blocked, cancelled, closed}
                 form.Show()
                 Raise(form, "OnKeyDown", New KeyEventArgs(Keys.Escape))
                 Application.DoEvents()
             Next
             Assert.True(kept.Visible)
+            Assert.True(blocked.Visible)
+            Assert.True(cancelled.Visible)
             Assert.False(closed.Visible)
         End Using
     End Sub
