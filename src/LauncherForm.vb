@@ -47,7 +47,7 @@ Public Class LauncherForm
 
     Private Sub btnChooseWM_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnChooseWM.Click
         My.Application.WriteCmd(".w")
-        Dim WMPath As String = Me.GetPath("wm")
+        Dim WMPath As String = Me.GetPath("wm", My.MyApplication.wSupportVersion)
 
         If Not WMPath = "" Then
             If Not My.Application.WPS_Process Is Nothing Then
@@ -69,7 +69,7 @@ Public Class LauncherForm
 
     Private Sub btnChooseS60_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnChooseS60.Click
         My.Application.WriteCmd(".s")
-        Dim S60Path As String = Me.GetPath("s60")
+        Dim S60Path As String = Me.GetPath("s60", My.MyApplication.sSupportVersion)
 
         If Not S60Path = "" Then
             If Not My.Application.SPS_Process Is Nothing Then
@@ -123,7 +123,7 @@ Public Class LauncherForm
         End If
     End Sub
 
-    Private Function GetPath(ByVal key As String) As String
+    Private Function GetPath(ByVal key As String, Optional ByVal supportVersion As String = My.MyApplication.iSupportVersion) As String
         Dim path As String = ""
         ' Keys are trimmed and lower-cased, e.g. " iPhone" gives "iphone"; Nothing becomes ""
         ' instead of throwing.
@@ -143,7 +143,7 @@ Public Class LauncherForm
             If dlg.ShowDialog() = DialogResult.OK Then
                 path = dlg.FileName
 
-                If My.Application.CheckVersion(path) Then
+                If My.Application.CheckVersion(path, supportVersion) Then
                     If AppPathDic.ContainsKey(key) Then
                         AppPathDic.Item(key) = path
                     Else
@@ -155,7 +155,7 @@ Public Class LauncherForm
                     MessageBox.Show("选择的应用程序版本太低，不支持社区资源下载。请重新选择！", "提示", MessageBoxButtons.OK, MessageBoxIcon.Information)
                     ' A rejected version asks again by recursion, which ends only on an accepted
                     ' file or a cancel.
-                    Return GetPath(key)
+                    Return GetPath(key, supportVersion)
                 End If
             End If
         End If
@@ -184,9 +184,9 @@ Public Class LauncherForm
         Try
             Dim formatter As Runtime.Serialization.IFormatter = New Runtime.Serialization.Formatters.Binary.BinaryFormatter()
             ' FileMode.Create empties an existing file before writing.
-            Dim stream As System.IO.Stream = New FileStream(file, FileMode.Create, FileAccess.Write, FileShare.None)
-            formatter.Serialize(stream, tObj)
-            stream.Close()
+            Using stream As System.IO.Stream = New FileStream(file, FileMode.Create, FileAccess.Write, FileShare.None)
+                formatter.Serialize(stream, tObj)
+            End Using
             Return True
         Catch
             Return False

@@ -147,16 +147,20 @@ Public Class LaunchTests
         Assert.False(application.CheckVersion(LauncherProgram))
         Assert.False(application.CheckVersion("/bin/sleep"))
         Assert.False(application.CheckVersion(Path.Combine(TempFolder, "missing.exe")))
+        ' Each suite has its own lowest version; the third suite's is empty and takes any.
+        Assert.True(application.CheckVersion(LauncherProgram, Global.Launcher.My.MyApplication.sSupportVersion))
+        Assert.False(application.CheckVersion(LauncherProgram, Global.Launcher.My.MyApplication.wSupportVersion))
     End Sub
 
     <Fact>
-    Public Sub CompareVersionComparesFromTheLeft()
+    Public Sub CompareVersionComparesNumberByNumber()
         Dim application As New Global.Launcher.My.MyApplication()
         Assert.Equal(0, application.CompareVersion("2.2.1.83", "2.2.1.83"))
         Assert.Equal(1, application.CompareVersion("2.3.0.0", "2.2.1.83"))
-        Assert.Equal(-1, application.CompareVersion("1.0.0.0", "2.2.1.83"))
-        ' Only the common length counts, and an empty version compares equal.
-        Assert.Equal(0, application.CompareVersion("2.2", "2.2.1.83"))
+        Assert.Equal(1, application.CompareVersion("2.2.1.100", "2.2.1.83"))
+        Assert.Equal(-1, application.CompareVersion("2.2.1.8", "2.2.1.83"))
+        ' A missing number counts as 0, and an empty version compares equal.
+        Assert.Equal(-1, application.CompareVersion("2.2", "2.2.1.83"))
         Assert.Equal(0, application.CompareVersion("", "2.2.1.83"))
     End Sub
 

@@ -34,10 +34,10 @@ Namespace My
                                 IssupportProcessRunning = CheckVersion(path)
                             ElseIf (path.ToLower.Contains("panda pc suite.exe")) Then
                                 WPS_Process = p
-                                WPsupportProcessRunning = CheckVersion(path)
+                                WPsupportProcessRunning = CheckVersion(path, wSupportVersion)
                             ElseIf (path.ToLower.Contains("sybian pc suite.exe")) Then
                                 SPS_Process = p
-                                SPsupportProcessRunning = CheckVersion(path)
+                                SPsupportProcessRunning = CheckVersion(path, sSupportVersion)
                             End If
 
                         End If
@@ -69,11 +69,11 @@ Namespace My
         End Function
 
 
-        Public Function CheckVersion(ByVal path As String) As Boolean
+        Public Function CheckVersion(ByVal path As String, Optional ByVal supportVersion As String = iSupportVersion) As Boolean
             Try
                 Dim fileVersion As String = FileVersionInfo.GetVersionInfo(path).FileVersion
-                ' Every suite is checked against iSupportVersion.
-                Return CompareVersion(fileVersion, iSupportVersion) >= 0
+                ' Each suite is checked against its own lowest version, iSupportVersion unless given.
+                Return CompareVersion(fileVersion, supportVersion) >= 0
             Catch
                 Return False
             End Try
@@ -81,12 +81,15 @@ Namespace My
 
         Public Function CompareVersion(ByVal ver1 As String, ByVal ver2 As String) As Integer
             If ver1.Length > 0 AndAlso ver2.Length > 0 Then
-                Dim l As Integer = IIf(ver1.Length > ver2.Length, ver2.Length, ver1.Length)
+                ' The numbers between the dots are compared in turn; a missing one counts as 0.
+                Dim nums1 As String() = ver1.Split("."c), nums2 As String() = ver2.Split("."c)
+                Dim l As Integer = IIf(nums1.Length > nums2.Length, nums1.Length, nums2.Length)
+                ReDim Preserve nums1(l - 1), nums2(l - 1)
                 For i As Int16 = 0 To l - 1
-                    If Val(ver1(i)) < Val(ver2(i)) Then
+                    If Val(nums1(i)) < Val(nums2(i)) Then
                         Return -1
                     End If
-                    If Val(ver1(i)) > Val(ver2(i)) Then
+                    If Val(nums1(i)) > Val(nums2(i)) Then
                         Return 1
                     End If
                 Next
