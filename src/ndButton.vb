@@ -340,7 +340,7 @@ Public Class ndButton
         GraphicSupport.WriteText(g, ndText, ndTextFont, Me.Enabled, ndTextAlign, ndTextColor, iXLeftHoldPlace, iYTopHoldPlace, Me.Width - (iXLeftHoldPlace + iXRightHoldPlace), Me.Height - (iYTopHoldPlace + iYBomHoldPlace) + 1 - iToolTipHeight)
     End Sub
 
-    Private Sub MainForm_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
+    Private Sub ndButton_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
         Me.Invalidate()
         ' With auto-size on, the size follows the currently shown image. If the state images
         ' differ in size, a resize snaps the button to whichever image is showing.

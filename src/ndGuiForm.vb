@@ -174,7 +174,7 @@ Public Class ndGuiForm
     ''' <summary>
     ''' 窗口大小变化时
     ''' </summary>
-    Private Sub MainForm_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
+    Private Sub Form_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
         ' The band and grid sizes depend on the client size, so the whole window is repainted, not
         ' only the newly exposed strip.
         Invalidate() '重新绘制窗口
