@@ -23,13 +23,13 @@ Public Class ndForm
         BeforeFormShow()                               '显示窗体前修正事件        
         Me.Update()
         If Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.None Then
-            Dim X = Screen.FromControl(Me).WorkingArea
+            Dim workingArea = Screen.FromControl(Me).WorkingArea
             ' Mod by the width of the screen at the origin, e.g. a working area at X=1920 beside a
             ' 1920-wide screen becomes X=0, and one at X=0 stays 0.
-            X.X = X.X Mod Screen.GetBounds(New Point()).Width
+            workingArea.X = workingArea.X Mod Screen.GetBounds(New Point()).Width
             ' For a borderless form, maximizing uses these bounds, so it fills the working area
             ' rather than the whole screen.
-            Me.MaximizedBounds = X
+            Me.MaximizedBounds = workingArea
         End If
         ' Pending messages are handled here so the form has painted before it is activated.
         Application.DoEvents()
