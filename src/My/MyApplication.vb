@@ -97,14 +97,14 @@ Namespace My
             Return 0
         End Function
 
-        Public Sub WriteCmd(ByVal extention As String)
+        Public Sub WriteCmd(ByVal extension As String)
             Dim cmd As String = ""
             If My.Application.CommandLineArgs.Count > 0 Then
                 cmd = My.Application.CommandLineArgs.Item(0)
                 CheckFolder(ShareFilePath)
                 ' A new GUID gives every write its own file, and the extension marks which suite
                 ' should pick it up.
-                Dim path As String = ShareFilePath + System.Guid.NewGuid.ToString("N") + extention
+                Dim path As String = ShareFilePath + System.Guid.NewGuid.ToString("N") + extension
                 Using sw As New StreamWriter(path, False)
                     sw.Write(cmd)
                     sw.Flush()
